@@ -1,0 +1,45 @@
+Imports System.Data.OleDb
+Imports System.IO
+Imports System.IO.Compression
+Imports System.IO.Packaging
+
+Module modZIP
+    Private msModuleName As String = "frmServiceSelection"
+
+    ''' <summary>
+    ''' Writes the file's bytes as the single part of a new package at TargetZip. On any error it
+    ''' logs and returns False.
+    ''' </summary>
+    Public Function ZipMyFile(ByVal FileToZip As String, ByVal TargetZip As String) As Boolean
+        ZipMyFile = False
+
+
+
+        Try
+            Call DeleteMyFile(TargetZip)
+
+            Dim b As Byte()
+            Dim myZipFile As ZipPackage = ZipPackage.Open(TargetZip, IO.FileMode.Create)
+            b = IO.File.ReadAllBytes(FileToZip)
+            ' Only the file name is kept for the part name. For example, C:\work\job.ps becomes
+            ' part /job.ps.
+            Dim Uri As Uri = PackUriHelper.CreatePartUri(New Uri(System.IO.Path.GetFileName(FileToZip), UriKind.Relative))
+            Dim part = myZipFile.CreatePart(Uri, "application/zip", CompressionOption.Maximum)
+            part.GetStream().Write(b, 0, b.Length)
+            ' Close writes the package out, so the zip on disk is incomplete until this runs.
+            myZipFile.Close()
+            b = Nothing
+            Uri = Nothing
+            part = Nothing
+
+            ZipMyFile = True
+        Catch ex As Exception
+            Dim sMsg As String = ""
+            sMsg += "" + FileToZip + vbNewLine
+            sMsg += "FileToZip: " + FileToZip & vbNewLine
+            sMsg += "TargetZip" + TargetZip & vbNewLine
+            WriteToErrorLog(msModuleName, ("ZipMyFile"), ex.Message, Erl)
+        End Try
+
+    End Function
+End Module
