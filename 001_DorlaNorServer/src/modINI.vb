@@ -1,4 +1,8 @@
 Module modINI
+    Private msModuleName As String = "modINI"
+
+    Public gsIniFileName As String = My.Application.Info.DirectoryPath.ToString & "\" & My.Application.Info.AssemblyName & "_Settings.ini"
+
     ''' <summary>
     ''' Returns True once the file is rewritten; any exception, a missing file included, is
     ''' swallowed and yields False.
