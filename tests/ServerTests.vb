@@ -79,7 +79,7 @@ Public Class ServerTests
     End Sub
 
     <Fact>
-    Public Sub StartWithoutTheClientTriesToMapItsDrive()
+    Public Sub StartWithoutTheClientSaysNotFound()
         modPrograms.gsDorlaNor_Client_INI_Path = Path.Combine(msDir, "absent.ini")
         modPrograms.gsDorlaNor_Server_INI_Path = Path.Combine(msDir, "absent.ini")
         modPrograms.SaveProgramSettings()
