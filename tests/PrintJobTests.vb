@@ -103,12 +103,8 @@ Public Class PrintJobTests
 
     ' The dialog as frmMain opens it for /settings, acted on from inside its modal loop.
     Private Shared Sub WhileSettingsAreOpen(oAction As Action(Of frmSettings))
-        Using oDialog As New frmSettings(), oTimer As New Timer() With {.Interval = 100}
-            AddHandler oTimer.Tick, Sub()
-                                        If oDialog.Visible Then oTimer.Stop() : oAction(oDialog)
-                                    End Sub
-            oTimer.Start()
-            oDialog.LoadTheForm(Nothing)
+        Using oDialog As New frmSettings()
+            WhileDialogIsOpen(oDialog, oAction, Sub() oDialog.LoadTheForm(Nothing))
         End Using
     End Sub
 

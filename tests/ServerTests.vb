@@ -102,23 +102,11 @@ Public Class ServerTests
         Assert.Contains("maptsclient.exe", HelperCalls())
     End Sub
 
-    ' Acts on the open printers dialog from inside its modal loop, as the user would.
-    Private Shared Sub WhileDialogIsOpen(oAction As Action(Of frmPrinters), oOpen As Action)
-        Dim oDialog As frmPrinters = DorlaNor_Server.My.MyProject.Forms.frmPrinters
-        Using oTimer As New Timer() With {.Interval = 100}
-            AddHandler oTimer.Tick, Sub()
-                                        If oDialog.Visible Then oTimer.Stop() : oAction(oDialog)
-                                    End Sub
-            oTimer.Start()
-            oOpen()
-        End Using
-    End Sub
-
     <Fact>
     Public Sub SelectPrinterWritesTheDoubleClickedPrinter()
         StartServer()
         Dim sRows As String = ""
-        WhileDialogIsOpen(Sub(oDialog)
+        WhileDialogIsOpen(DorlaNor_Server.My.MyProject.Forms.frmPrinters, Sub(oDialog)
                               Dim oRows = oDialog.ListView1.Items.Cast(Of ListViewItem)
                               sRows = String.Join("|", oRows.Select(Function(o) o.SubItems(0).Text & "," & o.SubItems(1).Text & "," & o.SubItems(2).Text))
                               oRows.First(Function(o) o.SubItems(1).Text = "Microsoft XPS Document Writer").Selected = True
@@ -129,7 +117,7 @@ Public Class ServerTests
         Assert.Equal("Microsoft XPS Document Writer", modINI.ReadIni("Settings", "gsSelectedPrinter", "", msServerIni))
 
         ' Closed without a double-click: nothing changes.
-        WhileDialogIsOpen(Sub(oDialog) oDialog.Close(), AddressOf mForm.cmdSelectPrinter.PerformClick)
+        WhileDialogIsOpen(DorlaNor_Server.My.MyProject.Forms.frmPrinters, Sub(oDialog) oDialog.Close(), AddressOf mForm.cmdSelectPrinter.PerformClick)
         Assert.Equal("Microsoft XPS Document Writer", mForm.lblPrinter.Text)
         Assert.Equal("Microsoft XPS Document Writer", modINI.ReadIni("Settings", "gsSelectedPrinter", "", msServerIni))
     End Sub
