@@ -87,6 +87,11 @@ Public Class ServerTests
         mForm.Show()
         Assert.Equal("DorlaNor Client Not Found.", mForm.lblStatus.Text)
         Assert.Equal("Not Visible", mForm.lblRemoteClient.Text)
+
+        ' No helper in the working directory: both report that it could not be started.
+        Environment.CurrentDirectory = msDir
+        Assert.False(modNetworking.MapTSClient())
+        Assert.False(modNetworking.UnMapTSClient())
     End Sub
 
     <Fact>
@@ -145,6 +150,15 @@ Public Class ServerTests
     End Sub
 
     <Fact>
+    Public Sub ShutdownEndsItWithoutExit()
+        StartServer()
+        Dim oArgs As New FormClosingEventArgs(CloseReason.WindowsShutDown, False)
+        GetType(Form).GetMethod("OnFormClosing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(mForm, {oArgs})
+        Assert.False(oArgs.Cancel)
+        Assert.Contains("unmaptsclient.exe", HelperCalls())
+    End Sub
+
+    <Fact>
     Public Sub ErrorsAreAppendedButForTheTwoIgnoredMessages()
         Dim sLog As String = modErrorReporting.sErrorLogFile
         Assert.True(modErrorReporting.WriteToErrorLog("frmX", "RoutineA", "first fault", 0))
@@ -176,8 +190,10 @@ Public Class ServerTests
 
     <Fact>
     Public Sub IniReadsFoundAbsentAndDefaultAndWritesInPlace()
+        ' Another section's key, a key ending in the same name and a value naming a key come first.
         Dim sIni As String = Path.Combine(msDir, "rules.ini")
-        File.WriteAllText(sIni, "[Settings]" & vbCrLf & "gbColor=True" & vbCrLf & "[Other]" & vbCrLf)
+        File.WriteAllText(sIni, "[Other]" & vbCrLf & "gbColor=Other" & vbCrLf & "[Settings]" & vbCrLf & "note=gsSelectedPrinter" & vbCrLf &
+            "mygbColor=Keep" & vbCrLf & "gbColor=True" & vbCrLf)
         Assert.Equal("True", modINI.ReadIni("Settings", "gbColor", "x", sIni))
         Assert.Equal("x", modINI.ReadIni("Settings", "gsSelectedPrinter", "x", sIni))
         Assert.Equal("x", modINI.ReadIni("Settings", "gbColor", "x", Path.Combine(msDir, "none.ini")))
@@ -186,8 +202,7 @@ Public Class ServerTests
         Assert.True(modINI.WriteIni("Settings", "gsSelectedPrinter", "Fax", sIni))
         Assert.Equal("False", modINI.ReadIni("Settings", "gbColor", "x", sIni))
         Assert.Equal("Fax", modINI.ReadIni("Settings", "gsSelectedPrinter", "x", sIni))
-        Dim sLines() As String = File.ReadAllLines(sIni).Where(Function(s) s <> "").ToArray()
-        Assert.Equal({"[Settings]", "gsSelectedPrinter=Fax", "gbColor=False", "[Other]"}, sLines)
+        Assert.Equal({"[Other]", "gbColor=Other", "[Settings]", "gsSelectedPrinter=Fax", "note=gsSelectedPrinter", "mygbColor=Keep", "gbColor=False"}, File.ReadAllLines(sIni))
         Assert.False(modINI.WriteIni("Settings", "gbColor", "True", Path.Combine(msDir, "none.ini")))
     End Sub
 End Class

@@ -4,8 +4,8 @@ Imports System.Threading
 Imports System.Windows.Forms
 
 ''' <summary>
-''' Tray form. Closing only hides it unless Exit was chosen; a one-second timer reloads the server
-''' INI and refreshes the printer and colour controls.
+''' Tray form. Closing by the user only hides it unless Exit was chosen; a one-second timer reloads
+''' the server INI and refreshes the printer and colour controls.
 ''' </summary>
 Public Class frmMain
     Private msModuleName As String = "frmMain"
@@ -15,7 +15,7 @@ Public Class frmMain
     Private Sub frmMain_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
 
-            If mbOkToClose = True Then
+            If mbOkToClose = True OrElse e.CloseReason <> CloseReason.UserClosing Then
 
                 ' The tray icon is disposed before exit, then the unmap helper is started.
                 NotifyIcon1.Dispose()
@@ -24,7 +24,8 @@ Public Class frmMain
             Else
 
                 ' Cancelling keeps the process alive; the tray icon's Show item or a double-click
-                ' brings the form back.
+                ' brings the form back. Logoff, shutdown and other closes not made by the user end
+                ' it above.
                 e.Cancel = True : Me.Visible = False : Exit Sub
 
             End If

@@ -18,25 +18,25 @@ Module modINI
         Dim i As Integer
 
         Dim iKeyExists As Boolean = False
+        Dim bInSection As Boolean = False
 
         Try
 
-            ' Substring test anywhere in the line, so Key found inside another key or a value also
-            ' counts as existing.
+            ' Only a line that starts with Key= inside the given section counts as existing.
             For Each line As String In System.IO.File.ReadAllLines(sInitFullPath)
-                If line.Contains(Key) Then iKeyExists = True : Exit For
+                If line.StartsWith("[") Then bInSection = (line = "[" + Section + "]")
+                If bInSection AndAlso line.StartsWith(Key + "=") Then iKeyExists = True : Exit For
             Next
 
             If Not iKeyExists Then
 
                 Section = "[" + Section + "]"
-                Value = Value + vbCrLf
                 Dim lines As New List(Of String)(System.IO.File.ReadAllLines(sInitFullPath))
 
                 For i = 0 To lines.Count - 1
                     ' Inserts under every line equal to the header; without a matching header the
                     ' file is rewritten unchanged.
-                    If lines(i) = Section Then lines.Insert(i + 1, Key + "=" + Value + vbCrLf)
+                    If lines(i) = Section Then lines.Insert(i + 1, Key + "=" + Value)
                 Next i
 
                 System.IO.File.WriteAllLines(sInitFullPath, lines.ToArray)
@@ -48,11 +48,12 @@ Module modINI
                 Dim lines As New List(Of String)(System.IO.File.ReadAllLines(sInitFullPath))
 
                 i = 0
+                bInSection = False
 
                 For i = 0 To lines.Count - 1
-                    ' Only the first line containing Key= is replaced, whichever section it sits
-                    ' in.
-                    If lines(i).Contains(Key + "=") Then
+                    ' Only the first line starting with Key= in the given section is replaced.
+                    If lines(i).StartsWith("[") Then bInSection = (lines(i) = Section)
+                    If bInSection AndAlso lines(i).StartsWith(Key + "=") Then
                         lines(i) = Key + "=" + Value
                         Exit For
                     End If
@@ -73,7 +74,7 @@ Module modINI
     End Function
 
     ''' <summary>
-    ''' Section is ignored; the first line whose text before '=' equals Key wins. Value is returned
+    ''' The first line in Section whose text before '=' equals Key wins. Value is returned
     ''' when the key is absent or the file cannot be read.
     ''' </summary>
     Function ReadIni(ByVal Section As String, ByVal Key As String, ByVal Value As String _
@@ -83,6 +84,7 @@ Module modINI
         Dim sLineArray() As String
 
         Dim bKeyFound As Boolean
+        Dim bInSection As Boolean = False
 
         Dim sValue As String
 
@@ -90,9 +92,10 @@ Module modINI
 
             For Each sLine In System.IO.File.ReadAllLines(sInitFullPath)
 
+                If sLine.StartsWith("[") Then bInSection = (sLine = "[" + Section + "]")
                 sLineArray = sLine.Split(New Char() {"="c})
 
-                If sLineArray(0) = Key Then
+                If bInSection AndAlso sLineArray(0) = Key Then
                     ' Text after a second '=' is dropped: "a=b=c" yields "b". A bare line equal to
                     ' Key throws here and Value is returned.
                     sValue = sLineArray(1)

@@ -1,10 +1,10 @@
 Imports System
 Module modNetworking
     ''' <summary>
-    ''' The Boolean return turns -1 and 1 into True, so every path returns True, failure included.
+    ''' True once the helper has started or is already running; False when it cannot be started.
     ''' </summary>
     Public Function MapTSClient() As Boolean
-        MapTSClient = -1
+        MapTSClient = False
 
         Dim sMTSC_FullPath As String
         Dim sMTSC_Args As String
@@ -58,6 +58,7 @@ Module modNetworking
                 Else
 
                 End If
+                myProcess.Dispose()
 
             Else
 
@@ -74,10 +75,10 @@ Module modNetworking
     End Function
 
     ''' <summary>
-    ''' Same pattern for unmaptsclient.exe, started with no arguments; also True on every path.
+    ''' Same pattern for unmaptsclient.exe, started with no arguments.
     ''' </summary>
     Public Function UnMapTSClient() As Boolean
-        UnMapTSClient = -1
+        UnMapTSClient = False
 
         Dim sMTSC_FullPath As String
 
@@ -123,6 +124,7 @@ Module modNetworking
                 Else
 
                 End If
+                myProcess.Dispose()
 
             Else
 
