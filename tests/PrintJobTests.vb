@@ -14,7 +14,7 @@ Public Class PrintJobTests
     Private Shared ReadOnly msExeIni As String = Path.Combine(msExeDir, "DorlaNor_Settings.ini")
     Private Shared ReadOnly msExeLog As String = Path.Combine(msExeDir, "ErrorLog.txt")
     Private ReadOnly msDir As String = Path.Combine(Path.GetTempPath(), "dorlanor_" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly msWork As String = Path.Combine(msDir, "work")
+    Private ReadOnly msWork As String = Path.Combine(msDir, "work folder")
 
     Public Sub New()
         Directory.CreateDirectory(msWork)
@@ -29,7 +29,7 @@ Public Class PrintJobTests
     End Sub
 
     Private Shared Function PostScriptJob(sText As String) As Byte()
-        Return Text.Encoding.ASCII.GetBytes("%!PS" & vbLf & "/Helvetica findfont 24 scalefont setfont" & vbLf &
+        Return Text.Encoding.GetEncoding(28591).GetBytes("%!PS" & vbLf & "/Helvetica findfont 24 scalefont setfont" & vbLf &
             "72 720 moveto (" & sText & ") show" & vbLf & "showpage" & vbLf)
     End Function
 
@@ -66,7 +66,7 @@ Public Class PrintJobTests
     Public Sub JobOnStandardInputEndsZippedOnTheRemotePC()
         Dim sTarget As String = Path.Combine(msDir, "remote", "NewPrintJob", "NewJob.zip")
         WriteExeSettings(False, msWork & "/", sTarget.Replace("/", "\"))
-        For Each sText As String In {"First job", "Second job"}
+        For Each sText As String In {"First café job", "Second job"}
             RunDorlaNor("", PostScriptJob(sText))
             Using oZip As ZipArchive = ZipFile.OpenRead(sTarget)
                 Dim oEntry As ZipArchiveEntry = oZip.Entries.Single(Function(o) o.Name.EndsWith(".ps"))

@@ -20,9 +20,10 @@ Module MainModule
             ' from the same user in the same second get the same name.
             strPathToFile = gsWorkFolder + Environment.UserName + "_" + CurrentFileTime
 
-            gsPostScriptFile = DoubleQuoteMyPath(strPathToFile + ".ps")
-            gsPDFFile = DoubleQuoteMyPath(strPathToFile + ".pdf")
-            gsZipFile = DoubleQuoteMyPath(strPathToFile + ".zip")
+            ' Kept unquoted for the file calls; the GhostScript command line quotes them.
+            gsPostScriptFile = strPathToFile + ".ps"
+            gsPDFFile = strPathToFile + ".pdf"
+            gsZipFile = strPathToFile + ".zip"
 
             ' FileMode.Create truncates an existing file of that name.
             fsStreamToFile = New System.IO.FileStream(gsPostScriptFile, IO.FileMode.Create)
@@ -32,11 +33,12 @@ Module MainModule
             Dim swStreamWriter As System.IO.StreamWriter
 
             ' ReadToEnd below holds the whole job in memory as one string, so memory use grows
-            ' with job size.
-            swStreamWriter = New System.IO.StreamWriter(fsStreamToFile)
+            ' with job size. Latin-1 (28591) maps each byte to one character and back, so the job's
+            ' bytes are written unchanged.
+            swStreamWriter = New System.IO.StreamWriter(fsStreamToFile, System.Text.Encoding.GetEncoding(28591))
 
             'Create reader to read in the print data from the printer
-            srStreamReader = New System.IO.StreamReader(System.Console.OpenStandardInput())
+            srStreamReader = New System.IO.StreamReader(System.Console.OpenStandardInput(), System.Text.Encoding.GetEncoding(28591), False)
 
             'Dump our stream to file
             swStreamWriter.Write(srStreamReader.ReadToEnd())
@@ -90,12 +92,14 @@ Module MainModule
                 ' The wait is capped at 60000 ms (60 s). A slower process keeps running.
                 MP.WaitForExit(60000)
             End If
-            ' This is set before ExitCode is read. If the process has not exited, ExitCode throws
-            ' and the error is logged, yet True is still returned.
+            ' The exit code is read only once the process has exited.
             bRetVal = True
-            Dim iExitCode As Integer = MP.ExitCode
-            Dim sText As String = iExitCode.ToString
-            System.Diagnostics.Debug.Print(sText)
+            If MP.HasExited Then
+                Dim iExitCode As Integer = MP.ExitCode
+                Dim sText As String = iExitCode.ToString
+                System.Diagnostics.Debug.Print(sText)
+            End If
+            MP.Dispose()
         Catch excep As Exception
             WriteToErrorLog(msModuleName, "RunMyProccess", excep.Message, Erl)
         End Try

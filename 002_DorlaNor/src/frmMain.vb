@@ -16,7 +16,7 @@ Public Class frmMain
             ElseIf ExtrapolatePrintJob() Then
 
                 If gbCreatePDF Then
-                    RunMyProccess(gsGhostScriptEXE, "-dBATCH -dNOPAUSE -sDEVICE=pdfwrite -sOutputFile=" & gsPDFFile & " " & gsPostScriptFile, False, True)
+                    RunMyProccess(gsGhostScriptEXE, "-dBATCH -dNOPAUSE -sDEVICE=pdfwrite -sOutputFile=" & DoubleQuoteMyPath(gsPDFFile) & " " & DoubleQuoteMyPath(gsPostScriptFile), False, True)
                     Using dlgSave As New SaveFileDialog With {.Filter = "PDF File (*.pdf)|*.pdf", .DefaultExt = "pdf"}
                         If dlgSave.ShowDialog(Me) = DialogResult.OK Then
                             CopyMyFileUsingWindows(gsPDFFile, dlgSave.FileName)

@@ -19,8 +19,9 @@ Module modZIP
             Call DeleteMyFile(TargetZip)
 
             Dim b As Byte()
-            Dim myZipFile As ZipPackage = ZipPackage.Open(TargetZip, IO.FileMode.Create)
+            ' Read before the package is opened, so a missing source leaves no open, partial zip.
             b = IO.File.ReadAllBytes(FileToZip)
+            Dim myZipFile As ZipPackage = ZipPackage.Open(TargetZip, IO.FileMode.Create)
             ' Only the file name is kept for the part name. For example, C:\work\job.ps becomes
             ' part /job.ps.
             Dim Uri As Uri = PackUriHelper.CreatePartUri(New Uri(System.IO.Path.GetFileName(FileToZip), UriKind.Relative))
