@@ -17,7 +17,7 @@ Module modINI
 
         Dim i As Integer
 
-        Dim iKeyExists As Boolean = False
+        Dim bKeyExists As Boolean = False
         Dim bInSection As Boolean = False
 
         Try
@@ -25,10 +25,10 @@ Module modINI
             ' Only a line that starts with Key= inside the given section counts as existing.
             For Each line As String In System.IO.File.ReadAllLines(sInitFullPath)
                 If line.StartsWith("[") Then bInSection = (line = "[" + Section + "]")
-                If bInSection AndAlso line.StartsWith(Key + "=") Then iKeyExists = True : Exit For
+                If bInSection AndAlso line.StartsWith(Key + "=") Then bKeyExists = True : Exit For
             Next
 
-            If Not iKeyExists Then
+            If Not bKeyExists Then
 
                 Section = "[" + Section + "]"
                 Dim lines As New List(Of String)(System.IO.File.ReadAllLines(sInitFullPath))
