@@ -62,7 +62,7 @@ Module modNetworking
 
             Else
 
-                MapTSClient = 1
+                MapTSClient = True
 
             End If
 
@@ -128,7 +128,7 @@ Module modNetworking
 
             Else
 
-                UnMapTSClient = 1
+                UnMapTSClient = True
 
             End If
 
