@@ -11,22 +11,22 @@ Module modCopyUsingWindows
         Dim bRetVal As Boolean = False
         Try
 
-            ' FLOP and RST are module-level and shared with the worker thread, so calls must not
-            ' overlap.
-            FLOP = New SHFILEOPSTRUCT
+            ' moFileOperation and mCopyResult are module-level and shared with the worker thread,
+            ' so calls must not overlap.
+            moFileOperation = New SHFILEOPSTRUCT
             ' The handle is read here on the calling thread, before the worker starts. Any shell
             ' dialog is owned by the main form.
-            FLOP.hwnd = frmMain.Handle
-            FLOP.wFunc = FO_Func.FO_COPY
+            moFileOperation.hwnd = frmMain.Handle
+            moFileOperation.wFunc = FO_Func.FO_COPY
             ' The shell reads these fields as null-separated lists that end with an empty entry,
             ' so a single path needs the extra trailing null.
-            FLOP.pFrom = sSource & vbNullChar & vbNullChar
-            FLOP.pTo = sTarget & vbNullChar & vbNullChar
+            moFileOperation.pFrom = sSource & vbNullChar & vbNullChar
+            moFileOperation.pTo = sTarget & vbNullChar & vbNullChar
             ' The two enums share one field because their values are distinct bits: &H1 Or &H10 Or
             ' &H200 Or &H400 = &H611 (1553), which fits the Short field. With these flags an
             ' existing target is overwritten, missing folders are created, and no error dialog
             ' appears, so failures show only in the result.
-            FLOP.fFlags = CopyFlags_enum.MultipleDestinationFiles_f Or CopyFlags_enum.NoConfirmation_f Or NameMappings_Enum.NoConfirmMakeDir_nm Or NameMappings_Enum.NoErrorUI_nm
+            moFileOperation.fFlags = CopyFlags_enum.MultipleDestinationFiles_f Or CopyFlags_enum.NoConfirmation_f Or NameMappings_Enum.NoConfirmMakeDir_nm Or NameMappings_Enum.NoErrorUI_nm
 
             moCopyThread = New Threading.Thread(AddressOf ExecuteMyCopyCommand)
             moCopyThread.Start()
@@ -36,11 +36,11 @@ Module modCopyUsingWindows
                 My.Application.DoEvents()
             End While
             ' The copy result also becomes the process exit code.
-            Environment.ExitCode = RST
+            Environment.ExitCode = mCopyResult
 
             ' Any nonzero result counts as failure, including values not named in
             ' CopyExitCode_Enum.
-            If Environment.ExitCode = 0 Then
+            If Environment.ExitCode = CopyExitCode_Enum.Worked_e Then
                 bRetVal = True
             End If
 
@@ -133,18 +133,18 @@ Module modCopyUsingWindows
     End Enum
 
     ''' <summary>
-    ''' The caller reads RST only after IsAlive turns False, so the worker's write comes before the
-    ''' read.
+    ''' The caller reads mCopyResult only after IsAlive turns False, so the worker's write comes
+    ''' before the read.
     ''' </summary>
-    Private FLOP As SHFILEOPSTRUCT
-    Private RST As CopyExitCode_Enum
+    Private moFileOperation As SHFILEOPSTRUCT
+    Private mCopyResult As CopyExitCode_Enum
 
     ''' <summary>
-    ''' Runs on the worker thread and leaves its result in RST.
+    ''' Runs on the worker thread and leaves its result in mCopyResult.
     ''' </summary>
     Private Sub ExecuteMyCopyCommand()
         Try
-            RST = SHFileOperation(FLOP)
+            mCopyResult = SHFileOperation(moFileOperation)
         Catch excp As Exception
 
         End Try
