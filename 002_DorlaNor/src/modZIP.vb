@@ -35,11 +35,7 @@ Module modZIP
 
             ZipMyFile = True
         Catch ex As Exception
-            Dim sMsg As String = ""
-            sMsg += "" + FileToZip + vbNewLine
-            sMsg += "FileToZip: " + FileToZip & vbNewLine
-            sMsg += "TargetZip" + TargetZip & vbNewLine
-            WriteToErrorLog(msModuleName, ("ZipMyFile"), ex.Message, Erl)
+            WriteToErrorLog(msModuleName, "ZipMyFile", ex.Message, Erl)
         End Try
 
     End Function
